@@ -286,7 +286,7 @@ Public Class P2140Mon
     Private Sub DeadmanWorkerThread()
 
         Dim pollCount As Integer = 0
-        While True
+        While ServiceState <> SERVICE_STATE.SERVICE_STOPPED
             If ServiceState = SERVICE_STATE.SERVICE_STOPPING Then
                 Thread.Sleep(5000)
                 If ServiceState <> SERVICE_STATE.SERVICE_STOPPING Then Exit While
