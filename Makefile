@@ -2,7 +2,7 @@
 # Mono, all under Xvfb since the tray's tests need an X display.
 NUGET_PACKAGES ?= $(HOME)/.nuget/packages
 XUNIT = mono $(NUGET_PACKAGES)/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
-TESTS = 001_P2140/tests/bin/Debug/net48/P2140.Tests.dll 002_P2140Mon/tests/bin/Debug/net48/P2140Mon.Tests.dll
+TESTS = 001_P2140/tests/bin/Debug/net48/P2140.Tests.dll 002_P2140Mon/tests/bin/Debug/net48/P2140Mon.Tests.dll 003_P2140MonTray/tests/bin/Debug/net48/P2140MonTray.Tests.dll
 
 all:
 	mkdir -p install

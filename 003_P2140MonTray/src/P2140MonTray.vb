@@ -161,7 +161,7 @@ Module P2140MonTray
             ' NotifyIcon opens its menu only on right click. Invoking the private
             ' ShowContextMenu opens it on any button.
             Dim mi As MethodInfo = ni.GetType().GetMethod("ShowContextMenu", BindingFlags.Instance Or BindingFlags.NonPublic)
-            mi.Invoke(ni, Nothing)
+            If mi IsNot Nothing Then mi.Invoke(ni, Nothing)
         End Sub
     End Class
 

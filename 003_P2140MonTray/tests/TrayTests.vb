@@ -1,0 +1,46 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Threading
+Imports System.Windows.Forms
+Imports Xunit
+
+Public Class TrayTests
+    Private ReadOnly folder As String = Path.GetDirectoryName(GetType(P2140MonTray.frmOptions).Assembly.Location)
+
+    Private Shared Function Field(ByVal target As Object, ByVal name As String) As Object
+        Return target.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(target)
+    End Function
+
+    Private Shared Sub Invoke(ByVal target As Object, ByVal name As String, ByVal ParamArray args As Object())
+        target.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, args)
+    End Sub
+
+    <Fact>
+    Public Sub StatusItemsTakeTheFieldsOfStatsDat()
+        File.Delete(Path.Combine(folder, "stats.dat"))
+        Dim context As Object = Activator.CreateInstance(GetType(P2140MonTray.frmOptions).Assembly.GetType("P2140MonTray.P2140MonTray+MyAppContext"), True)
+        Dim items As Menu.MenuItemCollection = CType(Field(context, "cm"), ContextMenu).MenuItems
+        Try
+            Thread.Sleep(1600)
+            Assert.Equal("P2140 Temperature: ", items(0).Text)
+
+            File.WriteAllText(Path.Combine(folder, "stats.dat"), "76.9748F|12.84V / 2A|12.0054V / 4A|4.9982V / 2A")
+            Thread.Sleep(1600)
+            Assert.Equal("P2140 Temperature: " & vbTab & "76.9748F", items(0).Text)
+            Assert.Equal("Power Source: " & vbTab & "12.84V / 2A", items(1).Text)
+            Assert.Equal("Primary Rail: " & vbTab & "12.0054V / 4A", items(3).Text)
+            Assert.Equal("Secondary Rail: " & vbTab & "4.9982V / 2A", items(4).Text)
+            Assert.Equal("Options. . .", items(6).Text)
+            Assert.Equal("Exit", items(8).Text)
+
+            File.Delete(Path.Combine(folder, "stats.dat"))
+            Thread.Sleep(1600)
+            Assert.Equal("Secondary Rail: " & vbTab & "4.9982V / 2A", items(4).Text)
+
+            ' A click with any button goes through the handler without throwing.
+            Invoke(context, "ni_MouseDown", Field(context, "_ni"), New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0))
+        Finally
+            Invoke(context, "Exit_Click", Nothing, EventArgs.Empty)
+        End Try
+    End Sub
+End Class
