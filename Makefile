@@ -11,6 +11,6 @@ all:
 	dotnet build P2140.slnx
 
 test: all
-	MONO_IOMAP=all xvfb-run -a $(XUNIT) $(TESTS) -noshadow
+	MONO_IOMAP=all xvfb-run -a $(XUNIT) $(TESTS) -noshadow -parallel none
 
 .PHONY: all test

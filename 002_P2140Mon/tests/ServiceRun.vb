@@ -1,6 +1,3 @@
-Imports System.IO
-Imports System.Threading
-
 ''' <summary>
 ''' Runs P2140Mon under Mono's service host (mono-service) in a temporary install folder, on its
 ''' own copy of the stand-in board, with Shutdown.bat and WakeUp.bat that count their runs.
