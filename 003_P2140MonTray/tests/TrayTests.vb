@@ -1,11 +1,5 @@
-Imports System.IO
-Imports System.Reflection
-Imports System.Threading
-Imports System.Windows.Forms
-Imports Xunit
-
 Public Class TrayTests
-    Private ReadOnly folder As String = Path.GetDirectoryName(GetType(P2140MonTray.frmOptions).Assembly.Location)
+    Private ReadOnly folder As String = Path.GetDirectoryName(GetType(frmOptions).Assembly.Location)
 
     Private Shared Function Field(ByVal target As Object, ByVal name As String) As Object
         Return target.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(target)
@@ -18,7 +12,7 @@ Public Class TrayTests
     <Fact>
     Public Sub StatusItemsTakeTheFieldsOfStatsDat()
         File.Delete(Path.Combine(folder, "stats.dat"))
-        Dim context As Object = Activator.CreateInstance(GetType(P2140MonTray.frmOptions).Assembly.GetType("P2140MonTray.P2140MonTray+MyAppContext"), True)
+        Dim context As Object = Activator.CreateInstance(GetType(frmOptions).Assembly.GetType("P2140MonTray.P2140MonTray+MyAppContext"), True)
         Dim items As Menu.MenuItemCollection = CType(Field(context, "cm"), ContextMenu).MenuItems
         Try
             Thread.Sleep(1600)
