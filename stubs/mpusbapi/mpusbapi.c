@@ -188,19 +188,15 @@ uint32_t _MPUSBRead(void *handle, void *data, uint32_t length, uint32_t *receive
     *received = 0;
     if (handle != &handle_marker || reply_length == 0) return 0;
     *received = reply_length < length ? reply_length : length;
-    memcpy(data, reply, *received);
+    if (data) memcpy(data, reply, *received);
     reply_length = 0;
     return 1;
 }
 
+/* Takes the pending reply like _MPUSBRead, reporting only its length. */
 uint32_t _MPUSBReadInt(void *handle, uint32_t length, uint32_t *received, uint32_t ms)
 {
-    (void)ms;
-    *received = 0;
-    if (handle != &handle_marker || reply_length == 0) return 0;
-    *received = reply_length < length ? reply_length : length;
-    reply_length = 0;
-    return 1;
+    return _MPUSBRead(handle, NULL, length, received, ms);
 }
 
 int _MPUSBClose(void *handle) { return handle == &handle_marker; }
