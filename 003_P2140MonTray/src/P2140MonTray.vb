@@ -52,7 +52,7 @@ Module P2140MonTray
                     Try
                         ' The first match wins. A missing folder throws and is ignored, and
                         ' Exit For also stops the drive loop.
-                        Dim F() As String = Directory.GetFiles(drive.RootDirectory.ToString() & "\Program Files\Alroria", "P2140.exe", SearchOption.AllDirectories)
+                        Dim F() As String = Directory.GetFiles(Path.Combine(drive.RootDirectory.ToString(), "Program Files\Alroria"), "P2140.exe", SearchOption.AllDirectories)
                         If F.Length > 0 Then
                             psuMonFullName = F(0)
                             Exit For
@@ -61,7 +61,7 @@ Module P2140MonTray
 
                     End Try
                     Try
-                        Dim F() As String = Directory.GetFiles(drive.RootDirectory.ToString() & "\Program Files (x86)\Alroria", "P2140.exe", SearchOption.AllDirectories)
+                        Dim F() As String = Directory.GetFiles(Path.Combine(drive.RootDirectory.ToString(), "Program Files (x86)\Alroria"), "P2140.exe", SearchOption.AllDirectories)
                         If F.Length > 0 Then
                             psuMonFullName = F(0)
                             Exit For
@@ -143,9 +143,9 @@ Module P2140MonTray
             Dim psuMonStartInfo As ProcessStartInfo = New ProcessStartInfo()
             psuMonStartInfo.FileName = psuMonFullName
             psuMonStartInfo.Verb = "runas"
-            ' For example, "C:\Program Files\Alroria\P2140.exe" becomes "c:\program
-            ' files\alroria".
-            psuMonStartInfo.WorkingDirectory = psuMonFullName.ToLower.Replace("\p2140.exe", "")
+            ' For example, "C:\Program Files\Alroria\P2140.exe" becomes "C:\Program
+            ' Files\Alroria", the folder that holds the program.
+            psuMonStartInfo.WorkingDirectory = Path.GetDirectoryName(psuMonFullName)
             Process.Start(psuMonStartInfo)
         End Sub
 

@@ -37,4 +37,35 @@ Public Class TrayTests
             Invoke(context, "Exit_Click", Nothing, EventArgs.Empty)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub LauncherItemRunsAnInstalledP2140InItsOwnFolder()
+        Dim programFolder As String = "/Program Files/Alroria/bin"
+        Dim created As String = If(Not Directory.Exists("/Program Files"), "/Program Files", If(Not Directory.Exists("/Program Files/Alroria"), "/Program Files/Alroria", programFolder))
+        Dim record As String = Path.Combine(Path.GetTempPath(), "P2140-launched.txt")
+        Dim context As Object = Nothing
+        Try
+            Directory.CreateDirectory(programFolder)
+            File.WriteAllText(Path.Combine(programFolder, "P2140.exe"), "#!/bin/sh" & vbLf & "pwd > '" & record & "'" & vbLf)
+            Process.Start("chmod", "+x '" & programFolder & "/P2140.exe'").WaitForExit()
+            File.Delete(record)
+
+            context = Activator.CreateInstance(GetType(frmOptions).Assembly.GetType("P2140MonTray.P2140MonTray+MyAppContext"), True)
+            Dim items As Menu.MenuItemCollection = CType(Field(context, "cm"), ContextMenu).MenuItems
+            Assert.Equal("Launch PSUmoni 2140", items(6).Text)
+            Assert.Equal("Options. . .", items(8).Text)
+
+            items(6).PerformClick()
+            Dim waited As Integer = 0
+            While (Not File.Exists(record) OrElse New FileInfo(record).Length = 0) AndAlso waited < 10000
+                Thread.Sleep(100)
+                waited += 100
+            End While
+            Assert.Equal(programFolder, File.ReadAllText(record).Trim())
+        Finally
+            If context IsNot Nothing Then Invoke(context, "Exit_Click", Nothing, EventArgs.Empty)
+            If Directory.Exists(created) Then Directory.Delete(created, True)
+            File.Delete(record)
+        End Try
+    End Sub
 End Class
