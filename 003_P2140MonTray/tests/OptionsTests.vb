@@ -35,7 +35,7 @@ Public Class OptionsTests
         Return File.ReadAllText(Path.Combine(folder, "state.dat"))
     End Function
 
-    Private Shared Function WaitFor(ByVal condition As Func(Of Boolean)) As Boolean
+    Friend Shared Function WaitFor(ByVal condition As Func(Of Boolean)) As Boolean
         Dim deadline As DateTime = DateTime.Now.AddSeconds(15)
         While Not condition()
             If DateTime.Now > deadline Then Return False

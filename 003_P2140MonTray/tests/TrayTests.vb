@@ -56,11 +56,7 @@ Public Class TrayTests
             Assert.Equal("Options. . .", items(8).Text)
 
             items(6).PerformClick()
-            Dim waited As Integer = 0
-            While (Not File.Exists(record) OrElse New FileInfo(record).Length = 0) AndAlso waited < 10000
-                Thread.Sleep(100)
-                waited += 100
-            End While
+            Assert.True(OptionsTests.WaitFor(Function() File.Exists(record) AndAlso New FileInfo(record).Length > 0))
             Assert.Equal(programFolder, File.ReadAllText(record).Trim())
         Finally
             If context IsNot Nothing Then Invoke(context, "Exit_Click", Nothing, EventArgs.Empty)
