@@ -93,10 +93,12 @@ Public Class P2140Mon
         Dim MainThreadStart As New ThreadStart(AddressOf MonitorWorkerThread)
         Dim MainThread As New Thread(MainThreadStart)
         MainThread.Start()
-        ' OnStart returns only after the monitor thread's first pass sets RUNNING.
-        While ServiceState <> SERVICE_STATE.SERVICE_RUNNING
+        ' OnStart returns only after the monitor thread's first pass sets RUNNING, and fails if
+        ' the thread ended before that.
+        While ServiceState <> SERVICE_STATE.SERVICE_RUNNING And ServiceState <> SERVICE_STATE.SERVICE_STOPPING
             Thread.Sleep(100)
         End While
+        If ServiceState = SERVICE_STATE.SERVICE_STOPPING Then Throw New Exception(MyName + " has failed to start.")
         'Start watchdog thread now that main thread is running
         Dim DeadmanThreadStart As New ThreadStart(AddressOf DeadmanWorkerThread)
         Dim DeadmanThread As New Thread(DeadmanThreadStart)
@@ -312,8 +314,9 @@ Public Class P2140Mon
         P.WorkingDirectory = workingDirectory
         P.Arguments = arguments
         P.CreateNoWindow = True
-        Dim p2 As System.Diagnostics.Process = System.Diagnostics.Process.Start(P)
-        If wait Then p2.WaitForExit()
+        Using p2 As System.Diagnostics.Process = System.Diagnostics.Process.Start(P)
+            If wait Then p2.WaitForExit()
+        End Using
 
     End Sub
 

@@ -15,6 +15,17 @@ Public Class P2140MonTests
     End Sub
 
     <Fact>
+    Public Sub StartFailsWhenTheMonitorEndsInItsFirstPass()
+        ' The first poll finds the lockout with no state.dat, which ends the monitor thread.
+        Using s As New ServiceRun(Nothing)
+            s.SetBoard("state", 7)
+            s.Start("P2140Mon has encountered an unhandled exception")
+            Assert.True(ServiceRun.WaitFor(Function() Not s.Has("service.lock")))
+            Assert.DoesNotContain("P2140Mon has started.", s.Log())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PauseStopsPollingUntilContinueAndStopEndsTheService()
         Using s As New ServiceRun("ignore")
             s.Start()

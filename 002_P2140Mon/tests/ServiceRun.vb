@@ -23,7 +23,7 @@ Public Class ServiceRun
         Next
     End Sub
 
-    Public Sub Start()
+    Public Sub Start(Optional ByVal entry As String = "P2140Mon has started.")
         Dim info As New ProcessStartInfo("mono-service", "-d:" & Dir & " -l:" & lockFile & " " & Path.Combine(Dir, "P2140Mon.exe"))
         info.UseShellExecute = False
         info.EnvironmentVariables("P2140_BOARD") = Path.Combine(Dir, "board.txt")
@@ -31,7 +31,7 @@ Public Class ServiceRun
         info.EnvironmentVariables("MONO_IOMAP") = "all"
         info.EnvironmentVariables("MONO_EVENTLOG_TYPE") = "local:" & Path.Combine(Dir, "log")
         Process.Start(info).WaitForExit()
-        WaitFor(Function() Log().Contains("P2140Mon has started."))
+        WaitFor(Function() Log().Contains(entry))
         pid = Read("service.lock").Trim()
     End Sub
 
