@@ -381,22 +381,22 @@ Public Class frmOptions
         If ((2 And board.cb.LEDS_lsb) > 0) Then
             pPulseStart.BackColor = Drawing.Color.Green
         End If
-        If ((3 And board.cb.LEDS_lsb) > 0) Then
+        If ((4 And board.cb.LEDS_lsb) > 0) Then
             pFanFault.BackColor = Drawing.Color.Red
         End If
-        If ((4 And board.cb.LEDS_lsb) > 0) Then
+        If ((8 And board.cb.LEDS_lsb) > 0) Then
             pDelayOn.BackColor = Drawing.Color.Green
         End If
-        If ((5 And board.cb.LEDS_lsb) > 0) Then
+        If ((16 And board.cb.LEDS_lsb) > 0) Then
             pACPI.BackColor = Drawing.Color.Green
         End If
-        If ((6 And board.cb.LEDS_lsb) > 0) Then
+        If ((32 And board.cb.LEDS_lsb) > 0) Then
             pPowerGood.BackColor = Drawing.Color.Green
         End If
-        If ((7 And board.cb.LEDS_lsb) > 0) Then
+        If ((64 And board.cb.LEDS_lsb) > 0) Then
             pPSU.BackColor = Drawing.Color.Green
         End If
-        If ((8 And board.cb.LEDS_lsb) > 0) Then
+        If ((128 And board.cb.LEDS_lsb) > 0) Then
             pFan.BackColor = Drawing.Color.Green
         End If
 
@@ -410,7 +410,7 @@ Public Class frmOptions
         If ((2 And board.cb.LEDS_msb) > 0) Then
             pPrimaryCurrent.BackColor = Drawing.Color.Green
         End If
-        If ((3 And board.cb.LEDS_msb) > 0) Then
+        If ((4 And board.cb.LEDS_msb) > 0) Then
             pSecondaryCurrent.BackColor = Drawing.Color.Green
         End If
 

@@ -110,9 +110,24 @@ Public Class OptionsTests
         Assert.Equal(Color.Red, form.pInputVoltage.BackColor)
         Assert.Equal(Color.Green, form.pPrimaryCurrent.BackColor)
         Assert.Equal(Color.Gray, form.pFan.BackColor)
+        Assert.Equal(Color.Gray, form.pACPI.BackColor)
+        Assert.Equal(Color.Red, form.pPowerGood.BackColor)
+        Assert.Equal(Color.Gray, form.pPSU.BackColor)
+        Assert.Equal(Color.Red, form.pSecondaryCurrent.BackColor)
 
         form.TabControl1.SelectedIndex = 0
         Assert.False(form.Timer1.Enabled)
+
+        ' Each light has a bit of its own: here fan fault and fan, with no jumper to grey them.
+        form.Dispose()
+        SetBoard("leds_lsb", 132)
+        SetBoard("leds_msb", 4)
+        SetBoard("jumpers", 0)
+        Open(3)
+        Assert.True(WaitFor(Function() form.pFan.BackColor = Color.Green))
+        Assert.Equal(Color.Red, form.pFanFault.BackColor)
+        Assert.Equal(Color.Gray, form.pDelayOn.BackColor)
+        Assert.Equal(Color.Green, form.pSecondaryCurrent.BackColor)
     End Sub
 
     <Fact>
