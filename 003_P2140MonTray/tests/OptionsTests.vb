@@ -183,6 +183,18 @@ Public Class OptionsTests
         Assert.False(File.Exists("/tmp/P2140Mon.exe.lock"))
     End Sub
 
+    <Fact>
+    Public Sub ServiceButtonIsDisabledWhereTheServiceIsNotInstalled()
+        Dim exe As String = Path.Combine(folder, "P2140Mon.exe")
+        File.Move(exe, exe & ".hidden")
+        Try
+            Open(4)
+            Assert.False(form.btnSvc.Enabled)
+        Finally
+            File.Move(exe & ".hidden", exe)
+        End Try
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         If form IsNot Nothing Then form.Dispose()
         If service.Status = ServiceControllerStatus.Running Then service.Stop()

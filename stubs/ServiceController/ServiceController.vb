@@ -2,7 +2,9 @@
 ' does not implement (each member throws NotImplementedException). It drives Mono's service host
 ' instead: a service runs while mono-service's lock file, /tmp/<name>.exe.lock, names a live
 ' process; Start launches mono-service on <name>.exe in the calling program's folder with the
-' caller's environment; Stop sends that process TERM. Only the members the tray calls are here.
+' caller's environment; Stop sends that process TERM. A service that does not run and has no
+' <name>.exe there is not installed: Status throws, as the service manager does for an unknown
+' name. Only the members the tray calls are here.
 
 Namespace Global.System.ServiceProcess
 
@@ -27,6 +29,8 @@ Namespace Global.System.ServiceProcess
 
         Public ReadOnly Property Status() As ServiceControllerStatus
             Get
+                If HostId() = "" AndAlso Not File.Exists(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, name & ".exe")) Then _
+                    Throw New InvalidOperationException("Service " & name & " was not found.")
                 Return If(HostId() = "", ServiceControllerStatus.Stopped, ServiceControllerStatus.Running)
             End Get
         End Property
