@@ -107,7 +107,11 @@ Module P2140MonTray
                 ' The marker is written only when absent, so repeated resumes leave an
                 ' existing file untouched.
                 If Not File.Exists(resumedFile) Then
-                    File.WriteAllText(resumedFile, "please do not delete me")
+                    ' A folder the user may not write to loses the marker instead of the tray.
+                    Try
+                        File.WriteAllText(resumedFile, "please do not delete me")
+                    Catch ex As Exception
+                    End Try
                 End If
             End If
 
@@ -120,6 +124,7 @@ Module P2140MonTray
                 ' Sleeps before the first read, so the labels stay bare for about 1.3 s after
                 ' start.
                 Thread.Sleep(1300)
+                If shuttingDown Then Exit While
 
                 Try
                     Dim t As String = File.ReadAllText(My.Application.Info.DirectoryPath & "\stats.dat", Encoding.Default)

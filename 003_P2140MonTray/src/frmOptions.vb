@@ -210,17 +210,17 @@ Public Class frmOptions
     End Sub
 
     ''' <summary>
-    ''' The label flips before the board call and stays flipped if the call throws.
+    ''' The label flips after the board call, so it stays as it was if the call throws.
     ''' </summary>
     Private Sub btnPrimaryPwr_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrimaryPwr.Click
         Try
             Select Case btnPrimaryPwr.Text
                 Case PRIMARY_DISABLE_TEXT
-                    btnPrimaryPwr.Text = PRIMARY_ENABLE_TEXT
                     board.DisablePrimary()
+                    btnPrimaryPwr.Text = PRIMARY_ENABLE_TEXT
                 Case Else
-                    btnPrimaryPwr.Text = PRIMARY_DISABLE_TEXT
                     board.EnablePrimary()
+                    btnPrimaryPwr.Text = PRIMARY_DISABLE_TEXT
             End Select
         Catch ex As Exception
         End Try
@@ -230,11 +230,11 @@ Public Class frmOptions
         Try
             Select Case btnSecondaryPwr.Text
                 Case SECONDARY_DISABLE_TEXT
-                    btnSecondaryPwr.Text = SECONDARY_ENABLE_TEXT
                     board.DisableSecondary()
+                    btnSecondaryPwr.Text = SECONDARY_ENABLE_TEXT
                 Case Else
-                    btnSecondaryPwr.Text = SECONDARY_DISABLE_TEXT
                     board.EnableSecondary()
+                    btnSecondaryPwr.Text = SECONDARY_DISABLE_TEXT
             End Select
         Catch ex As Exception
         End Try
@@ -244,11 +244,11 @@ Public Class frmOptions
         Try
             Select Case btnP5VPwr.Text
                 Case P5V_DISABLE_TEXT
-                    btnP5VPwr.Text = P5V_ENABLE_TEXT
                     board.DisableP5V()
+                    btnP5VPwr.Text = P5V_ENABLE_TEXT
                 Case Else
-                    btnP5VPwr.Text = P5V_DISABLE_TEXT
                     board.EnableP5V()
+                    btnP5VPwr.Text = P5V_DISABLE_TEXT
             End Select
         Catch ex As Exception
         End Try
