@@ -84,15 +84,16 @@ Public Class frmOptions
         ' Populate the service information to determine the state
         Dim serviceControllers() As ServiceController = System.ServiceProcess.ServiceController.GetServices()
         svc = New ServiceController("P2140Mon")
+        Dim status As ServiceControllerStatus
         ' Status throws where no such service is installed, and the button is then disabled.
         Try
-            Dim status As ServiceControllerStatus = svc.Status
+            status = svc.Status
         Catch ex As InvalidOperationException
             svc = Nothing
         End Try
 
         If Not svc Is Nothing Then
-            Select Case svc.Status
+            Select Case status
                 Case System.ServiceProcess.ServiceControllerStatus.Running
                     btnSvc.Text = SERVICE_STOP_TEXT
                 Case Else

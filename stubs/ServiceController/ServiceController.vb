@@ -29,9 +29,9 @@ Namespace Global.System.ServiceProcess
 
         Public ReadOnly Property Status() As ServiceControllerStatus
             Get
-                If HostId() = "" AndAlso Not File.Exists(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, name & ".exe")) Then _
-                    Throw New InvalidOperationException("Service " & name & " was not found.")
-                Return If(HostId() = "", ServiceControllerStatus.Stopped, ServiceControllerStatus.Running)
+                Dim id As String = HostId()
+                If id = "" AndAlso Not File.Exists(ServiceFile()) Then Throw New InvalidOperationException("Service " & name & " was not found.")
+                Return If(id = "", ServiceControllerStatus.Stopped, ServiceControllerStatus.Running)
             End Get
         End Property
 
@@ -39,8 +39,7 @@ Namespace Global.System.ServiceProcess
             If HostId() <> "" Then Throw New InvalidOperationException("Service " & name & " is already running.")
             ' A lock file left by a host that died would keep mono-service from starting.
             File.Delete(LockFile())
-            Dim folder As String = AppDomain.CurrentDomain.BaseDirectory
-            Dim info As New ProcessStartInfo("mono-service", "-d:" & folder & " " & Path.Combine(folder, name & ".exe"))
+            Dim info As New ProcessStartInfo("mono-service", "-d:" & AppDomain.CurrentDomain.BaseDirectory & " " & ServiceFile())
             info.UseShellExecute = False
             Process.Start(info).WaitForExit()
         End Sub
@@ -52,6 +51,11 @@ Namespace Global.System.ServiceProcess
             info.UseShellExecute = False
             Process.Start(info).WaitForExit()
         End Sub
+
+        ''' <summary>The service's program, in the calling program's folder.</summary>
+        Private Function ServiceFile() As String
+            Return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, name & ".exe")
+        End Function
 
         Private Function LockFile() As String
             Return Path.Combine(LockFolder, name & ".exe.lock")
