@@ -1,4 +1,4 @@
-Imports P2140API
+Imports P2140
 
 Imports System
 Imports System.Runtime.InteropServices
@@ -287,7 +287,6 @@ Public Class P2140Mon
     ''' </summary>
     Private Sub DeadmanWorkerThread()
 
-        Dim pollCount As Integer = 0
         While ServiceState <> SERVICE_STATE.SERVICE_STOPPED
             If ServiceState = SERVICE_STATE.SERVICE_STOPPING Then
                 Thread.Sleep(5000)
