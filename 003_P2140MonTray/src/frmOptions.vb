@@ -82,7 +82,6 @@ Public Class frmOptions
         End Try
 
         ' Populate the service information to determine the state
-        Dim serviceControllers() As ServiceController = System.ServiceProcess.ServiceController.GetServices()
         svc = New ServiceController("P2140Mon")
         Dim status As ServiceControllerStatus
         ' Status throws where no such service is installed, and the button is then disabled.

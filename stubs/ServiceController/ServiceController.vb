@@ -21,12 +21,6 @@ Namespace Global.System.ServiceProcess
             Me.name = name
         End Sub
 
-        ''' <summary>The services that mono-service runs now, one for each of its lock files.</summary>
-        Public Shared Function GetServices() As ServiceController()
-            Return Array.ConvertAll(Directory.GetFiles(LockFolder, "*.exe.lock"),
-                                    Function(lockFile) New ServiceController(Path.GetFileName(lockFile).Replace(".exe.lock", "")))
-        End Function
-
         Public ReadOnly Property Status() As ServiceControllerStatus
             Get
                 Dim id As String = HostId()
