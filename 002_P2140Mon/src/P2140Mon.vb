@@ -57,7 +57,7 @@ Public Class P2140Mon
     End Enum
 
     '** Member Variables **
-    Dim ServiceState As SERVICE_STATE = 0
+    Dim ServiceState As SERVICE_STATE = SERVICE_STATE.SERVICE_STARTING
     Dim MyName As String = My.Application.Info.AssemblyName
     Dim shuttingDown As Boolean = False
 
